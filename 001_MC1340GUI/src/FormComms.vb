@@ -9,6 +9,7 @@ Public Class FormComms
     Friend rxCharCount As Integer = 0
     Friend SimpodConnected As Boolean = False
     Friend commsState As Integer = 0 ' state machine for comms FSM
+    Friend manualDateTimeMode As Boolean = False ' read by FormMain to show lblWarning
     Dim calArray As String()
     Dim timeoutmS As Integer = 0
 

@@ -64,11 +64,14 @@ Public Class FormMain
         refreshComboboxFilesToLoad()
         ' The saved index is used only when it is below the last item; otherwise the first file is
         ' chosen.
-        If My.Settings.LoadFileIndex >= ComboBoxFiles.Items.Count - 1 Then
-            ComboBoxFiles.SelectedIndex = 0
-        Else
-            ComboBoxFiles.SelectedIndex = My.Settings.LoadFileIndex
-        End If
+        Try
+            If My.Settings.LoadFileIndex >= ComboBoxFiles.Items.Count - 1 Then
+                ComboBoxFiles.SelectedIndex = 0
+            Else
+                ComboBoxFiles.SelectedIndex = My.Settings.LoadFileIndex
+            End If
+        Catch ex As Exception 'there may be no calendar files yet
+        End Try
         txtFileName.Text = My.Settings.SavedFileName
         ComboSelectDays.SelectedIndex = 0
         DateTimePicker1.Value = New Date(thisYear, 1, 1)
@@ -221,6 +224,7 @@ Public Class FormMain
         ' Example: "btn045-14-02-2025#P3" gives "045", which is index 45.
         calendarbtnIndex = Mid(sender.name, 4, 3)
         Dim index As Integer = Val(calendarbtnIndex)
+        lblClickedButton.Text = sender.name
         ' Any click sets this flag, even a plain selection, so the unsaved-changes label shows
         ' afterwards.
         calendarButtonHasBeenClicked = True
@@ -591,6 +595,40 @@ Public Class FormMain
                 End If
             End If
         End If
+    End Sub
+
+    Private Sub btnLoad_Click(sender As Object, e As EventArgs)
+        Dim loadedArray() As String
+        Dim fileName As String = ComboBoxFiles.SelectedItem
+        Dim d As Date
+        Dim y As Integer
+        If fileName Is Nothing Then Exit Sub                'no file to load
+        loadedArray = loadFromFile(fileName)
+        If loadedArray(0) Is Nothing Then Exit Sub          'file could not be read, loadFromFile reported it
+        ' Entries 1 to 168 have the same index as the pattern textboxes. Setting the text raises
+        ' TextBox_TextChanged, which stores it in patternArray and runs the time checks.
+        For i As Integer = 1 To 168
+            patternTextboxArray(i).Text = loadedArray(i)
+        Next
+        initAllYearlyCalendarArray()                         'every year starts without patterns
+        ' From 169 on, a day "DD-MM-20YY" is followed by its pattern number.
+        For i As Integer = 169 To loadedArray.Length - 2 Step 2
+            If loadedArray(i) Is Nothing Then Exit For
+            d = New Date(Mid(loadedArray(i), 7, 4), Mid(loadedArray(i), 4, 2), Mid(loadedArray(i), 1, 2))
+            y = d.Year - thisYear
+            If y >= 0 And y <= UBound(yearlyCalendarArray, 1) Then
+                yearlyCalendarArray(y, d.DayOfYear) = Mid(yearlyCalendarArray(y, d.DayOfYear), 1, 17) & "#P" & loadedArray(i + 1)
+            End If
+        Next
+        ComboYear_SelectedIndexChanged(ComboYear, EventArgs.Empty)      'redraw the shown year with its patterns
+        activeCalendar = fileName
+        Me.Text = FORM_TEXT & activeCalendar
+        calendarTitleAndDate = loadedArray(0)                'heads the calendar sent to the Simpod
+        txtFileName.Text = fileName
+        My.Settings.LoadFileIndex = ComboBoxFiles.SelectedIndex
+        My.Settings.Save()
+        patternBoxHasChanged = False                         'the form now matches the file
+        calendarButtonHasBeenClicked = False
     End Sub
 
     Private Sub ComboYear_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboYear.SelectedIndexChanged

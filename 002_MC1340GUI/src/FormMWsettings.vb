@@ -1,0 +1,3 @@
+Public Class FormMWsettings
+    Inherits System.Windows.Forms.Form
+End Class
