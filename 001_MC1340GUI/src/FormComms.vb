@@ -40,6 +40,8 @@ Public Class FormComms
             ' ReadExisting returns only what is already buffered, often an empty string. Other
             ' exceptions, such as a closed port, pass to the caller's Catch, which resets to state
             ' 0.
+            ' Mono's ReadExisting waits for data when nothing is buffered, so return at once then.
+            If COMRS232.BytesToRead = 0 Then Return ""
             tmp = COMRS232.ReadExisting()
             rxCharCount += tmp.Length
         Catch ex As TimeoutException

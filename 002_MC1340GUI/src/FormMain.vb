@@ -974,7 +974,9 @@ Public Class FormMain
     End Sub
 
     Private Sub lblOpenFolder_Click(sender As Object, e As EventArgs) Handles lblOpenFolder.Click
-        System.Diagnostics.Process.Start("explorer.exe", SETTINGS_PATH)
+        ' Quoted and without its closing backslash, the folder keeps its backslashes when Mono splits
+        ' the command line.
+        System.Diagnostics.Process.Start("explorer.exe", """" & SETTINGS_PATH.TrimEnd("\"c) & """")
     End Sub
 
     Private Sub btnClrErrors_Click(sender As Object, e As EventArgs) Handles btnClrErrors.Click
