@@ -617,7 +617,7 @@ Public Class FormMain
             d = New Date(Mid(loadedArray(i), 7, 4), Mid(loadedArray(i), 4, 2), Mid(loadedArray(i), 1, 2))
             y = d.Year - thisYear
             If y >= 0 And y <= UBound(yearlyCalendarArray, 1) Then
-                yearlyCalendarArray(y, d.DayOfYear) = Mid(yearlyCalendarArray(y, d.DayOfYear), 1, 17) & "#P" & loadedArray(i + 1)
+                yearlyCalendarArray(y, d.DayOfYear) &= "#P" & loadedArray(i + 1)
             End If
         Next
         ComboYear_SelectedIndexChanged(ComboYear, EventArgs.Empty)      'redraw the shown year with its patterns
