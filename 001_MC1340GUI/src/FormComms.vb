@@ -128,9 +128,9 @@ Public Class FormComms
 
             Case 20 'send the current date and time to the simpod
                 ' DayOfWeek runs Sunday = 0 to Saturday = 6, so "-0" gives two digits, e.g.
-                ' Wednesday -> "-03". Date.Now.ToString follows the current culture's format.
+                ' Wednesday -> "-03". The date and time take one fixed format, whatever the culture.
                 Dim myDOW As Integer = Date.Now.DayOfWeek '1= Monday, 2 is Tuesday...
-                tmp = Date.Now.ToString + "-0" + myDOW.ToString + "##"
+                tmp = Date.Now.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture) + "-0" + myDOW.ToString + "##"
 
                 Try
                     COMRS232.Write(tmp)
@@ -189,9 +189,10 @@ Public Class FormComms
                     timeoutmS = 1000 'give 1S for response
                     commsState = 50
                 Catch
-                    ' State stays 40 here, so the load and write are retried on every tick until
-                    ' one succeeds.
+                    ' The send is dropped, and state 205 returns to the ready state after 2 s.
                     frmMain.txtErrorMessages.AppendText("Failed to write to COM port, COMRS232.Write")
+                    timeoutmS = 2000
+                    commsState = 205
                 End Try
 
             Case 50 ' waiting for 'OK' or NAK'

@@ -66,11 +66,11 @@ Public Class FormMain
         txtFileLocation.Text = SETTINGS_PATH
         updatePatternArray()
         refreshComboboxFilesToLoad()
-        ' A stored index is used only when it is below Count - 1; otherwise the first file is
+        ' A stored index is used when it is at most Count - 1; otherwise the first file, if any, is
         ' selected.
-        If My.Settings.LoadFileIndex < (ComboBoxFiles.Items.Count - 1) Then
+        If My.Settings.LoadFileIndex <= (ComboBoxFiles.Items.Count - 1) Then
             ComboBoxFiles.SelectedIndex = My.Settings.LoadFileIndex
-        Else
+        ElseIf ComboBoxFiles.Items.Count > 0 Then
             ComboBoxFiles.SelectedIndex = 0
         End If
         txtFileName.Text = My.Settings.SavedFileName
@@ -174,7 +174,7 @@ Public Class FormMain
         yrIndex = selectedYear - thisYear
         For month As Integer = 1 To 12
             Dim daysThisMonth As Integer = DateTime.DaysInMonth(selectedYear, month)
-            monthName = "#1/" & month.ToString & "/" & selectedYear.ToString & "#"
+            monthName = New Date(selectedYear, month, 1)
             ' Weekday counts Sunday as 1, so the row's first button is shifted right by
             ' weekDayName - 1 columns.
             weekDayName = Weekday(CDate(monthName), FirstDayOfWeek.Sunday)
@@ -369,6 +369,7 @@ Public Class FormMain
                 sender.backColor = Color.Red
             Else
                 patternArray(num) = sender.text
+                sender.backColor = SystemColors.Window ' a valid entry is no longer red
                 Dim outOfSeq As Integer = 0
                 ' Each start index is 21*n + 2, the first hour box of one of the eight patterns.
                 ' All eight are rechecked on every edit.
@@ -424,8 +425,9 @@ Public Class FormMain
                         patternTextboxArray(index + 1).BackColor = Color.Orange
                         count += 1
                     Else
-                        patternTextboxArray(index).BackColor = SystemColors.Window
-                        patternTextboxArray(index + 1).BackColor = SystemColors.Window
+                        ' A red box keeps its colour until its own text is valid again.
+                        If patternTextboxArray(index).BackColor <> Color.Red Then patternTextboxArray(index).BackColor = SystemColors.Window
+                        If patternTextboxArray(index + 1).BackColor <> Color.Red Then patternTextboxArray(index + 1).BackColor = SystemColors.Window
                     End If
                     prevTime = time
                 End If
@@ -500,6 +502,8 @@ Public Class FormMain
     Private Sub ComboYear_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboYear.SelectedIndexChanged
         ' change calendar display to selected Year
         clearCalendarButtonsArray()
+        ' Days selected in the year shown before are not selected in this one.
+        clearSelectedArray()
         ' The old buttons were disposed above, which removes them from TabPage2. Names and colours
         ' for the new grid come from the chosen year's stored row.
         createCalendarGridFromYearlyArray(CInt(ComboYear.SelectedItem))
@@ -512,6 +516,9 @@ Public Class FormMain
                     btn.Dispose()
                 End If
             Next
+            ' Emptying the slots leaves no disposed button for a day the next year lacks, such as
+            ' day 366.
+            Array.Clear(calendarButtonsArray, 0, calendarButtonsArray.Length)
         End If
     End Sub
     Private Sub applyPatterns(ByVal selectedYear As Integer)
@@ -744,6 +751,7 @@ Public Class FormMain
         Dim txt As String
         Dim strLen As Integer = Len(SETTINGS_PATH)
         ComboBoxFiles.Items.Clear()
+        If Not Directory.Exists(SETTINGS_PATH) Then Exit Sub ' saveToFile creates it on the first save
         For Each foundFile As String In My.Computer.FileSystem.GetFiles(SETTINGS_PATH)
             ' Cutting Len(SETTINGS_PATH) characters assumes each returned path begins with
             ' SETTINGS_PATH exactly as written. The last four characters are then removed as a dot

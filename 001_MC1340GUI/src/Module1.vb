@@ -238,15 +238,12 @@ Module Module1
 
         'this calculates the remainder and the number of full lines.
         'if the remainder is not zero, it works out how much padding is required to get the compiled array populated to the "fullRows" number (the array is zero based so a full row of 31 numbers are numbered from 0 to 30.)
-        length = compiledArray.Length - 1
-        ' CInt rounds to the nearest whole number rather than truncating, so the target row count
-        ' depends on that rounding. Worked example: 40 entries give last index 39, remainder 8,
-        ' fullRows 1, and padding up to 62 slots. 50 entries give last index 49, fullRows 2, and
-        ' padding up to 93 slots.
+        length = compiledArray.Length
+        ' Worked example: 40 entries give remainder 9, fullRows 1, and padding up to 62 slots.
+        ' 50 entries are also padded to 62, and 31 entries get no padding.
         remainder = length Mod 31
-        fullRows = CInt(length / 31)
-        ' The test uses the last index, not the count. 32 entries (last index 31) get no padding,
-        ' while 31 entries (last index 30) are padded to 62. Padding slots hold Nothing, not "00".
+        fullRows = length \ 31
+        ' Padding slots hold Nothing, not "00".
         If remainder Then
             finishingLoopValue = (fullRows + 1) * 31
             While counter < finishingLoopValue

@@ -62,10 +62,10 @@ Public Class FormMain
         ' patternArray is filled from the boxes here.
         updatePatternArray()                             'store patterns in array from textboxes
         refreshComboboxFilesToLoad()
-        ' The saved index is used only when it is below the last item; otherwise the first file is
+        ' The saved index is used when it is at most the last item; otherwise the first file is
         ' chosen.
         Try
-            If My.Settings.LoadFileIndex >= ComboBoxFiles.Items.Count - 1 Then
+            If My.Settings.LoadFileIndex > ComboBoxFiles.Items.Count - 1 Then
                 ComboBoxFiles.SelectedIndex = 0
             Else
                 ComboBoxFiles.SelectedIndex = My.Settings.LoadFileIndex
@@ -183,7 +183,7 @@ Public Class FormMain
 
         For thisMonth As Integer = 1 To 12
             Dim numDaysInMonth As Integer = DateTime.DaysInMonth(yearToDisplay, thisMonth)
-            DateA = "#1/" & thisMonth.ToString & "/" & yearToDisplay.ToString & "#"
+            DateA = New Date(yearToDisplay, thisMonth, 1)
             Day = Weekday(DateA, FirstDayOfWeek.Sunday)
             X = xStartLoc
             ' Day runs from 1 (Sunday) to 7, so the first button of the month shifts Day-1 columns
@@ -384,6 +384,7 @@ Public Class FormMain
                 ' Only valid values reach patternArray. A red box leaves patternArray holding the
                 ' last valid value.
                 patternArray(nameIndex) = sender.text                'store each textbox text in patternArray
+                sender.BackColor = SystemColors.Window               'a valid entry is no longer red
                 Dim total As Integer = 0                             'to change out of sequence time to orange
                 ' The sequence check must run first. It is the only check that resets boxes to the
                 ' window colour, so running it after the others would wipe their orange marks.
@@ -516,8 +517,9 @@ Public Class FormMain
                         patternTextboxArray(i + 1).BackColor = Color.Orange
                         total += 1
                     Else
-                        patternTextboxArray(i).BackColor = SystemColors.Window
-                        patternTextboxArray(i + 1).BackColor = SystemColors.Window
+                        ' A red box keeps its colour until its own text is valid again.
+                        If patternTextboxArray(i).BackColor <> Color.Red Then patternTextboxArray(i).BackColor = SystemColors.Window
+                        If patternTextboxArray(i + 1).BackColor <> Color.Red Then patternTextboxArray(i + 1).BackColor = SystemColors.Window
                     End If
                     ' pre is updated even for a 00:00 time, so an unset slot resets the baseline
                     ' to zero for the next one.
@@ -635,6 +637,7 @@ Public Class FormMain
         ' The order matters: dispose the old buttons, build new ones for the chosen year, then
         ' apply the pattern colours to those new buttons.
         clearCalendarButtonsArray()            'first clear array of buttons. Array is created in createCalendarGridFromYearlyArray
+        clearSelectedArray()                   'days selected in the year shown before are not selected in this one
         createCalendarGridFromYearlyArray(ComboYear.SelectedItem)           'Update calendar to view when combo box changed, The selected year is passed as a parameter
         applyPatterns(ComboYear.SelectedItem)
         ' The pickers reset to the whole selected year, so btnGo covers that year by default.
@@ -643,10 +646,12 @@ Public Class FormMain
     End Sub
     Private Sub clearCalendarButtonsArray()
         If calendarButtonsArray IsNot Nothing Then
-            ' Nothing slots are skipped. The disposed buttons stay referenced in the array.
+            ' Nothing slots are skipped. The slots are emptied, so a day that the next year lacks,
+            ' such as day 366, leaves no disposed button behind.
             For Each butn In calendarButtonsArray
                 If butn IsNot Nothing Then butn.Dispose()
             Next
+            Array.Clear(calendarButtonsArray, 0, calendarButtonsArray.Length)
         End If
     End Sub
     Private Sub applyPatterns(ByVal selectedYear As Integer)

@@ -70,7 +70,7 @@ Public Class CommsTests
                    Assert.Equal(before, frmComms.lblCOMport.Text)
 
                    Dim dateTime As String = Connect()
-                   Assert.Matches("^[^#]+-0" & CInt(Now.DayOfWeek) & "##$", dateTime)
+                   Assert.Matches("^" & Now.ToString("dd'/'MM'/'yyyy") & " \d\d:\d\d:\d\d-0" & CInt(Now.DayOfWeek) & "##$", dateTime)
                    Assert.Equal("Simpod connected", f.btnSimpodConnected.Text)
                    Assert.Equal(Color.YellowGreen, f.btnSimpodConnected.BackColor)
                    Assert.True(f.btnSendToSimpod.Enabled)
@@ -117,6 +117,17 @@ Public Class CommsTests
                    Assert.Equal("Simpod cannot accept new calendar, no space. Try deleting calendar in Simpod", f.btnSimpodConnected.Text)
                    Assert.Equal("Simpod is not ready", Answering("OK", Sub() f.btnSendToSimpod.PerformClick()))
                    Assert.True(WaitFor(Function() frmComms.commsState = 30))
+                   Assert.Equal("Simpod connected", f.btnSimpodConnected.Text)
+                   Assert.Equal("", pair.Read())
+
+                   ' A loaded file that is gone by the time of the send: nothing is sent, and the
+                   ' link goes back to ready.
+                   IO.File.Delete(SETTINGS_PATH & "NakTest.txt")
+                   f.txtErrorMessages.Clear()
+                   Answering("OK", Sub() f.btnSendToSimpod.PerformClick())
+                   Assert.True(WaitFor(Function() frmComms.commsState = 205))
+                   Assert.True(WaitFor(Function() frmComms.commsState = 30))
+                   Assert.Equal(1, Regex.Matches(f.txtErrorMessages.Text, "Failed to write").Count)
                    Assert.Equal("Simpod connected", f.btnSimpodConnected.Text)
                    Assert.Equal("", pair.Read())
                End Sub)

@@ -40,6 +40,39 @@ Public Class FilesTests
                    Assert.StartsWith("LoadTest ", calendarTitleAndDate)
                    Assert.Equal(g.ComboBoxFiles.SelectedIndex, Settings.LoadFileIndex)
                    Assert.False(g.patternBoxHasChanged Or g.calendarButtonHasBeenClicked)
+
+                   ' The next start chooses the file loaded last, even the last in the list.
+                   saveToFile("Other", New String(170) {}, New String(5, 370) {})
+                   g.refreshComboboxFilesToLoad()
+                   Settings.LoadFileIndex = g.ComboBoxFiles.Items.Count - 1
+                   Assert.Equal(Settings.LoadFileIndex, NewMain(2).ComboBoxFiles.SelectedIndex)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub ALeapYearsLastDayIsNotSavedWithTheNextYearShown()
+        UI.Run(Sub()
+                   Dim f = NewMain(1)
+                   Dim leap As Integer = Enumerable.Range(0, 5).First(Function(i) Date.IsLeapYear(thisYear + i))
+                   Dim common As Integer = Enumerable.Range(0, 5).First(Function(i) Not Date.IsLeapYear(thisYear + i))
+                   f.ComboYear.SelectedIndex = leap
+                   f.ComboYear.SelectedIndex = common
+                   f.btnSelectAll.PerformClick()
+                   f.btnP1.PerformClick()
+                   Day(f, 365).PerformClick()
+                   f.btnClearPattern.PerformClick()
+                   f.TabControl1.SelectedIndex = 2
+                   f.txtFileName.Text = "LeapTest"
+                   Answering("Yes", Sub() f.btnSave.PerformClick())
+
+                   Dim g = NewMain(2)
+                   g.ComboBoxFiles.SelectedItem = "LeapTest"
+                   g.btnLoad.PerformClick()
+                   g.TabControl1.SelectedIndex = 1
+                   g.ComboYear.SelectedIndex = common
+                   Assert.Equal(Color.LightBlue, Day(g, 364).BackColor)
+                   g.ComboYear.SelectedIndex = leap
+                   Assert.Equal(Color.White, Day(g, 366).BackColor)
                End Sub)
     End Sub
 
@@ -78,6 +111,8 @@ Public Class FilesTests
                    Assert.Equal({"10", "01", yy, "02", "01", "02", yy1, "08"}, packed.Skip(160).Take(8))
                    Assert.Equal(186, packed.Length)
                    Assert.All(packed.Skip(168), Sub(p) Assert.Null(p))
+                   ' Padding fills the last packet only: 31 entries make one packet, 32 and 50 two.
+                   Assert.Equal({31, 62, 62}, {31, 32, 50}.Select(Function(n) packArray(Enumerable.Repeat("1", n).ToArray()).Length))
                End Sub)
     End Sub
 End Class

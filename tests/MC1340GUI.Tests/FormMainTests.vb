@@ -45,6 +45,8 @@ Public Class FormMainTests
                    Dim f = NewMain()
                    Box(f, 2, part).Text = text
                    Assert.Equal(Color.Red, Box(f, 2, part).BackColor)
+                   Box(f, 1, 1).Text = "09"
+                   Assert.Equal(Color.Red, Box(f, 2, part).BackColor)
                    Box(f, 2, part).Text = "23"
                    Assert.NotEqual(Color.Red, Box(f, 2, part).BackColor)
                End Sub)
@@ -84,6 +86,8 @@ Public Class FormMainTests
                    Dim shown = Days(f)
                    Assert.Equal(Date.DaysInMonth(thisYear + 1, 2) + 337, shown.Count)
                    Assert.All(shown, Sub(b) Assert.Equal(thisYear + 1, DateOf(b).Year))
+                   ' Each day stands in the column of its weekday heading, S M T W T F S.
+                   Assert.All(shown, Sub(b) Assert.Equal(CInt(DateOf(b).DayOfWeek), (b.Left - 40) \ 25 Mod 7))
                    Assert.Equal(New Date(thisYear + 1, 1, 1), f.DateTimePicker1.Value)
                End Sub)
     End Sub
@@ -94,10 +98,12 @@ Public Class FormMainTests
                    Dim f = NewMain(1)
                    Day(f, 10).PerformClick()
                    f.btnP2.PerformClick()
+                   Day(f, 30).PerformClick()
                    f.ComboYear.SelectedIndex = 3
                    Assert.Equal(Color.White, Day(f, 10).BackColor)
                    Day(f, 20).PerformClick()
                    f.btnP4.PerformClick()
+                   Assert.Equal(Color.White, Day(f, 30).BackColor)
                    f.ComboYear.SelectedIndex = 0
                    Assert.Equal(Color.LightPink, Day(f, 10).BackColor)
                    Assert.Equal(Color.White, Day(f, 20).BackColor)

@@ -22,6 +22,8 @@ Friend Module UI
                                       Next
                                   End Sub)
             uiThread.SetApartmentState(ApartmentState.STA)
+            ' A month-first culture, so nothing the program reads or writes may hang on the culture.
+            uiThread.CurrentCulture = New Globalization.CultureInfo("en-US")
             uiThread.IsBackground = True
             uiThread.Start()
         End If
