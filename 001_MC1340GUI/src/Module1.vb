@@ -22,10 +22,8 @@ Module Module1
         Dim patternRowIterator As Integer
         Dim patternColumnIterator As Integer
         Dim success As Boolean = False
-        Dim strLigne As String
         Dim x As Integer
-        Dim month, monthAndDay, monthAndDayYear As String
-        Dim channel As String
+        Dim year, month, day, lastDayOfYear As String
         Try
             'Check that the folder exists before we try to save the file
             If (Not System.IO.Directory.Exists(SETTINGS_PATH)) Then
@@ -48,14 +46,12 @@ Module Module1
             ' Index 0 of patternArray is skipped. Indexes 1 to 168 are read, so it needs at least
             ' 169 elements.
             For patternRowIterator = 0 To 7
-                patternColumnIterator = 1
                 dataToWrite = dataToWrite & patternArray(i)
                 i += 1
                 For patternColumnIterator = 2 To 21
                     dataToWrite = dataToWrite & ", "
                     'Make sure there is always a two-character field
-                    strLigne = Format(Val(patternArray(i)), "00")
-                    dataToWrite = dataToWrite & strLigne
+                    dataToWrite = dataToWrite & Format(Val(patternArray(i)), "00")
                     i += 1
                 Next
                 saveFileStream.WriteLine(dataToWrite)
@@ -68,13 +64,13 @@ Module Module1
                     ' calendarArray must allow rows up to 366 in each of columns 0 to 4.
                     If InStr(calendarArray(x, i), "#P") Then
                         'Location of end of file= MWPxxxxxxCx
-                        month = Mid(calendarArray(x, i), 16, 2) 'MWSxys...d...pCn
-                        dataToWrite = month
-                        monthAndDayYear = month & "1231"
-                        monthAndDay = Mid(calendarArray(x, i), 11, 2)
-                        dataToWrite = dataToWrite & monthAndDay
-                        channel = Mid(calendarArray(x, i), 8, 2)
-                        dataToWrite = dataToWrite & channel
+                        year = Mid(calendarArray(x, i), 16, 2) 'MWSxys...d...pCn
+                        dataToWrite = year
+                        lastDayOfYear = year & "1231"
+                        month = Mid(calendarArray(x, i), 11, 2)
+                        dataToWrite = dataToWrite & month
+                        day = Mid(calendarArray(x, i), 8, 2)
+                        dataToWrite = dataToWrite & day
                         dataToWrite = dataToWrite & ","
                         dataToWrite = dataToWrite & Mid(calendarArray(x, i), 20, 1)
                         dataToWrite = dataToWrite & ","
@@ -82,7 +78,7 @@ Module Module1
                         ' InStr returns a position, so any match counts as True. The loader reads
                         ' these characters as year, month and day, so a column stops at an entry
                         ' for 31 December of its year.
-                        If InStr(dataToWrite, monthAndDayYear) Then
+                        If InStr(dataToWrite, lastDayOfYear) Then
                             Exit For
                         End If
                     End If
@@ -107,57 +103,46 @@ Module Module1
 
         'this function loads patterns and calendar from a file.
 
-        Dim x As String
-        Dim currentline As String
         Dim successcount As Integer
-        Dim i As Integer
-        Dim month As Integer
-        Dim year As Integer
-        Dim dayOfYear As Integer
-        Dim tempString As String
         Dim lengthOfCommand As Integer
-        Dim MWConfigurationCommand As String
+        Dim dateEntry As String
         ' The array has 3841 slots, and unfilled slots stay Nothing.
         Dim dataArray(3840) As String
         Try
             Using tfp As New Microsoft.VisualBasic.FileIO.TextFieldParser(SETTINGS_PATH + filename + ".txt")
                 tfp.TextFieldType = FileIO.FieldType.Delimited
                 tfp.SetDelimiters(",")
-                i = 0
                 successcount = 0
                 While Not tfp.EndOfData
                     Try
-                        Dim currentline3 As String() = tfp.ReadFields
-                        For Each currentline2 In currentline3
+                        Dim fields As String() = tfp.ReadFields
+                        For Each field In fields
                             ' 169 is the header field plus 8 pattern rows of 21 fields. This
                             ' relies on the header line containing no comma.
                             If successcount < 169 Then
-                                dataArray(successcount) = currentline2
+                                dataArray(successcount) = field
                                 successcount += 1
                             Else
                                 'Here we convert the MWconfiguration commands read from the file into commands that we can then send to the processor arrays.
                                 'First determine the length of the command.  This is important!
-                                lengthOfCommand = Len(currentline2)
+                                lengthOfCommand = Len(field)
                                 Select Case lengthOfCommand
                                     ' The loader reads the six characters as YYMMDD. For example,
                                     ' "241231" becomes "31-12-2024", which packArray later splits
                                     ' back into 31, 12 and 24.
                                     Case (6)
                                         'This is the ideal length of command and it will be created from this GUI.
-                                        'Next, we determine the Year and then the position (day of year)
-                                        year = 2000 + Val(Mid(currentline2, 1, 2))
-                                        month = year - Now.Year
                                         'Now construct the calendar array command:
-                                        MWConfigurationCommand = Mid(currentline2, 5, 2)
-                                        MWConfigurationCommand = MWConfigurationCommand & "-"
-                                        MWConfigurationCommand = MWConfigurationCommand & Mid(currentline2, 3, 2)
-                                        MWConfigurationCommand = MWConfigurationCommand & "-" & "20"
-                                        MWConfigurationCommand = MWConfigurationCommand & Mid(currentline2, 1, 2)
-                                        dataArray(successcount) = MWConfigurationCommand
+                                        dateEntry = Mid(field, 5, 2)
+                                        dateEntry = dateEntry & "-"
+                                        dateEntry = dateEntry & Mid(field, 3, 2)
+                                        dateEntry = dateEntry & "-" & "20"
+                                        dateEntry = dateEntry & Mid(field, 1, 2)
+                                        dataArray(successcount) = dateEntry
                                         successcount += 1
                                     Case (1)
                                         'This is the length of the command in older configuration files.
-                                        dataArray(successcount) = currentline2
+                                        dataArray(successcount) = field
                                         successcount = successcount + 1
                                     ' The empty field left by each trailing comma and the
                                     ' "------End------" line both land here and are dropped.
@@ -165,7 +150,6 @@ Module Module1
                                         'This is an invalid length and so we ignore this line.
                                 End Select
                             End If
-                            i = i + 1
                         Next
                     Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                         frmMain.txtErrorMessages.AppendText("Line " & ex.Message & "is not valid and will be skipped.")
@@ -187,7 +171,6 @@ Module Module1
         'The clean update is loaded into the compiled array.  The arrays are thus of different length.
         Dim length As Integer = sourceArray.Length - 1
         Dim i As Integer 'iterator for the source array
-        Dim temporaryString As String
         Dim compiledArray() As String = Nothing
         Dim counter As Integer = 0
         Dim remainder As Integer
@@ -218,19 +201,16 @@ Module Module1
                     compiledArray(counter) = sourceArray(i)
                     counter += 1
                 Else
-                    'The MWConfigurationCommand contains three parts; Day, Month and Year, with dash characters in between (DD-MM-20YY)
+                    'The dateEntry contains three parts; Day, Month and Year, with dash characters in between (DD-MM-20YY)
                     'So we need to strip the dash characters and break the other entries into pairs of two numbers and load them into the stream.
-                    temporaryString = Mid(sourceArray(i), 1, 2)
                     ReDim Preserve compiledArray(counter)
-                    compiledArray(counter) = temporaryString
+                    compiledArray(counter) = Mid(sourceArray(i), 1, 2)
                     counter += 1
-                    temporaryString = Mid(sourceArray(i), 4, 2)
                     ReDim Preserve compiledArray(counter)
-                    compiledArray(counter) = temporaryString
+                    compiledArray(counter) = Mid(sourceArray(i), 4, 2)
                     counter += 1
-                    temporaryString = Mid(sourceArray(i), 9, 2)
                     ReDim Preserve compiledArray(counter)
-                    compiledArray(counter) = temporaryString
+                    compiledArray(counter) = Mid(sourceArray(i), 9, 2)
                     counter += 1
                 End If
             End If
