@@ -169,17 +169,17 @@ Public Class FormMain
         Yplace = Yorigin
 
         Dim btnIndex As Integer = 1
-        Dim monthName As Object
-        Dim weekDayName As Object
+        Dim firstOfMonth As Date
+        Dim firstWeekday As Integer
         yrIndex = selectedYear - thisYear
         For month As Integer = 1 To 12
             Dim daysThisMonth As Integer = DateTime.DaysInMonth(selectedYear, month)
-            monthName = New Date(selectedYear, month, 1)
+            firstOfMonth = New Date(selectedYear, month, 1)
             ' Weekday counts Sunday as 1, so the row's first button is shifted right by
-            ' weekDayName - 1 columns.
-            weekDayName = Weekday(CDate(monthName), FirstDayOfWeek.Sunday)
+            ' firstWeekday - 1 columns.
+            firstWeekday = Weekday(firstOfMonth, FirstDayOfWeek.Sunday)
             Xplace = Xorigin
-            Xplace += (Xinterval * (weekDayName - 1))
+            Xplace += (Xinterval * (firstWeekday - 1))
             For dayIndex = 1 To daysThisMonth
                 ' Names come from the year's stored row, so pattern suffixes survive the rebuild,
                 ' and applyPatterns then colours them.
@@ -315,7 +315,7 @@ Public Class FormMain
         End If
     End Sub
     Private Sub createTextbox(ByVal Xloc As Integer, ByVal Yloc As Integer, ByVal Xsize As Integer, ByVal Ysize As Integer, _
-                              ByVal text As String, ByVal length As Integer, ByVal withHandeler As Boolean, _
+                              ByVal text As String, ByVal length As Integer, ByVal withHandler As Boolean, _
                               ByVal nameSuffix As String)
         Dim textboxIDStr As String
         ' Numbering starts at 1, and createPatternGrid is the only caller. That fixes the
@@ -334,7 +334,7 @@ Public Class FormMain
             .MaxLength = length
             .TextAlign = HorizontalAlignment.Center
         End With
-        If withHandeler = True Then
+        If withHandler = True Then
             AddHandler patternTextboxArray(textboxIndex).TextChanged, AddressOf Me.TextBox_TextChanged
             AddHandler patternTextboxArray(textboxIndex).Leave, AddressOf Me.TextBox_ControlLeave
         End If

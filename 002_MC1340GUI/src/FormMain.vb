@@ -45,7 +45,6 @@ Public Class FormMain
     End Sub
 
     Private Sub FormMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        'DESIGN ONE YEAR ONLY FOR THE CALENDAR. FOR PRODUCTION SNAP TO CORRECT YEAR AND MODIFY PROGRAM TO SUPPORT UP TO 5 YEARS FROM CURRENT ONWARDS
         thisYear = Now.Year               'displays this year (always). On load, displays full year
         ComboYear.Items.Add(thisYear)
         ComboYear.Items.Add(thisYear + 1)
@@ -115,10 +114,9 @@ Public Class FormMain
         Dim XOffset As Integer = 25                         'x offset of each button
         Dim YOffset As Integer = 19                         'day offset between each row of weeks. Weekday name is +3pixels
         Dim MonthYoffset As Integer = 19                         'day offset between each row of weeks. Weekday name is +3pixels
-        Dim yearToDisplay As Integer
         Dim X, Y As Integer
-        Dim DateA As Object
-        Dim Day As Object
+        Dim firstOfMonth As Date
+        Dim firstWeekday As Integer
         Dim yearOffset As Integer
         ButtonCounter = 1
         X = xStartLoc + 2
@@ -177,18 +175,17 @@ Public Class FormMain
         yStartLoc = 200
         Y = yStartLoc
         ButtonCounter = 1
-        yearToDisplay = selectedYear
         ' This is the row in yearlyCalendarArray; row 0 is the current year.
         yearOffset = selectedYear - thisYear
 
         For thisMonth As Integer = 1 To 12
-            Dim numDaysInMonth As Integer = DateTime.DaysInMonth(yearToDisplay, thisMonth)
-            DateA = New Date(yearToDisplay, thisMonth, 1)
-            Day = Weekday(DateA, FirstDayOfWeek.Sunday)
+            Dim numDaysInMonth As Integer = DateTime.DaysInMonth(selectedYear, thisMonth)
+            firstOfMonth = New Date(selectedYear, thisMonth, 1)
+            firstWeekday = Weekday(firstOfMonth, FirstDayOfWeek.Sunday)
             X = xStartLoc
-            ' Day runs from 1 (Sunday) to 7, so the first button of the month shifts Day-1 columns
-            ' to the right.
-            X += (XOffset * (Day - 1))
+            ' firstWeekday runs from 1 (Sunday) to 7, so the first button of the month shifts
+            ' firstWeekday-1 columns to the right.
+            X += (XOffset * (firstWeekday - 1))
             For z As Integer = 1 To numDaysInMonth
                 ' The name comes from the yearly array, so any "#Pn" stays on the button. The
                 ' colour is set later by applyPatterns.
@@ -263,7 +260,7 @@ Public Class FormMain
     End Sub
     Private Sub createPatternGrid()
         Dim outerbuttonXoffset As Integer = 27                        'origin (0,0) is top left of panel
-        Dim innerbuttonXoffset As Integer = 22
+        Dim innerbuttonYoffset As Integer = 22
         Dim ButtonXsize As Integer = 80
         Dim ButtonYsize As Integer = 60
         Dim XLoc As Integer = 250
@@ -286,13 +283,13 @@ Public Class FormMain
                 createTextbox(X, Y, 22, 15, "00", 2, True, "onH")
                 X = X + outerbuttonXoffset
                 createTextbox(X, Y, 22, 15, "00", 2, True, "onM")
-                Y = Y + innerbuttonXoffset
+                Y = Y + innerbuttonYoffset
                 X = X - outerbuttonXoffset
                 createTextbox(X, Y, 22, 15, "00", 2, True, "offH")
                 X = X + outerbuttonXoffset
                 createTextbox(X, Y, 22, 15, "00", 2, True, "offM")
                 X = X + ButtonXsize
-                Y = Y - innerbuttonXoffset
+                Y = Y - innerbuttonYoffset
             Next
 
         Next
@@ -326,7 +323,7 @@ Public Class FormMain
 
     End Sub
     Private Sub createTextbox(ByVal Xloc As Integer, Yloc As Integer, Xsize As Integer, Ysize As Integer,
-                              ByVal text As String, ByVal length As Integer, ByVal withHandeler As Boolean,
+                              ByVal text As String, ByVal length As Integer, ByVal withHandler As Boolean,
                               ByVal nameSuffix As String)        'generic procedure that creates a generic textbox
         textboxIndex += 1              'increment index of textboxes    
         Dim indexName As String = Format(textboxIndex, "000")
@@ -345,7 +342,7 @@ Public Class FormMain
             .MaxLength = length
             .TextAlign = HorizontalAlignment.Center
         End With
-        If withHandeler Then
+        If withHandler Then
             ' Handlers are attached after .Text is set, so the default "00" does not mark the
             ' pattern as changed.
             AddHandler patternTextboxArray(textboxIndex).TextChanged, AddressOf Me.TextBox_TextChanged
@@ -558,10 +555,8 @@ Public Class FormMain
         frmMWgen.Show()
     End Sub
     Private Sub btnSettings_Click(sender As Object, e As EventArgs) Handles btnSettings.Click
-        Dim flag As Boolean
-        flag = MenuStrip1.Visible
         ' The menu strip starts hidden and this button toggles it.
-        MenuStrip1.Visible = Not flag
+        MenuStrip1.Visible = Not MenuStrip1.Visible
     End Sub
 
     Private Sub FileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FileToolStripMenuItem.Click
@@ -882,18 +877,18 @@ Public Class FormMain
     End Sub
 
     Private Function checkCalendarData() As Boolean
-        Dim empty As Boolean = False
+        Dim hasPattern As Boolean = False
         For y As Integer = 0 To 4
             For i As Integer = 0 To 370
                 ' Returns True once any day in rows 0 to 4 has a pattern. Exit For leaves only the
                 ' day loop.
                 If InStr(yearlyCalendarArray(y, i), "#P") Then
-                    empty = True
+                    hasPattern = True
                     Exit For
                 End If
             Next
         Next
-        Return empty
+        Return hasPattern
     End Function
     Friend Sub refreshComboboxFilesToLoad()
         Dim fileName As String
@@ -1001,9 +996,7 @@ Public Class FormMain
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        Dim flag As Boolean
-        flag = frmComms.manualDateTimeMode
-        lblWarning.Visible = flag
+        lblWarning.Visible = frmComms.manualDateTimeMode
 
         ' This runs every 1000 ms, according to the designer interval.
         If patternBoxHasChanged Or calendarButtonHasBeenClicked Then
@@ -1034,10 +1027,8 @@ Public Class FormMain
                 y = Mid(s, 14, 4)
 
                 thisDate = New Date(y, m, d)
-                Dim date1 As Date = Nothing
-                Dim date2 As Date = Nothing
-                date1 = DateTimePicker1.Value
-                date2 = DateTimePicker2.Value
+                Dim date1 As Date = DateTimePicker1.Value
+                Dim date2 As Date = DateTimePicker2.Value
                 ' Equal dates are rejected too. The first button that fails the check exits the
                 ' whole loop.
                 If date2 > date1 Then
@@ -1051,13 +1042,11 @@ Public Class FormMain
         Next
 
     End Sub
-    Private Function applySelection(ByVal thisDate As Date, ByVal index As Integer)
+    Private Sub applySelection(ByVal thisDate As Date, ByVal index As Integer)
         Dim d As DayOfWeek()
         d = getDayOfWeekFromDropDown()
-        Dim date1 As Date = Nothing
-        Dim date2 As Date = Nothing
-        date1 = DateTimePicker1.Value
-        date2 = DateTimePicker2.Value
+        Dim date1 As Date = DateTimePicker1.Value
+        Dim date2 As Date = DateTimePicker2.Value
         ' Both ends of the range are inclusive.
         If (thisDate >= date1) And (thisDate <= date2) Then       'check date is within filtered range before processing the dates of the week. Also checks for leap years to prevent illegal dates
             For Each selectedDay As DayOfWeek In d                      'loop thru all dayofweeks in selected dropdown box
@@ -1069,7 +1058,7 @@ Public Class FormMain
                 End If
             Next
         End If
-    End Function
+    End Sub
 
     Private Function getDayOfWeekFromDropDown() As DayOfWeek()
         Dim d(7) As DayOfWeek
