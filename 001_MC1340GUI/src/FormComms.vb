@@ -129,7 +129,7 @@ Public Class FormComms
             Case 20 'send the current date and time to the simpod
                 ' DayOfWeek runs Sunday = 0 to Saturday = 6, so "-0" gives two digits, e.g.
                 ' Wednesday -> "-03". The date and time take one fixed format, whatever the culture.
-                Dim myDOW As Integer = Date.Now.DayOfWeek '1= Monday, 2 is Tuesday...
+                Dim myDOW As Integer = Date.Now.DayOfWeek
                 tmp = Date.Now.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture) + "-0" + myDOW.ToString + "##"
 
                 Try
