@@ -201,7 +201,7 @@ Module Module1
                     compiledArray(counter) = sourceArray(i)
                     counter += 1
                 Else
-                    'The dateEntry contains three parts; Day, Month and Year, with dash characters in between (DD-MM-20YY)
+                    'A date entry from loadFromFile contains three parts; Day, Month and Year, with dash characters in between (DD-MM-20YY)
                     'So we need to strip the dash characters and break the other entries into pairs of two numbers and load them into the stream.
                     ReDim Preserve compiledArray(counter)
                     compiledArray(counter) = Mid(sourceArray(i), 1, 2)
